@@ -37,8 +37,11 @@ Partial Public Class Form1
             Next
         End If
 
-        ' End below exits before Application.Run ever shows the form.
-        System.Diagnostics.Process.Start(cmds(1), cmdLine)
+        ' End below exits before Application.Run ever shows the form. With no program named
+        ' there is nothing to start, and the launcher ends quietly.
+        If cmds.Length > 1 Then
+            System.Diagnostics.Process.Start(cmds(1), cmdLine)
+        End If
 
         End
 

@@ -70,7 +70,7 @@ Public Class Form1
     ''' </summary>
     Dim mode As Integer
 
-    Dim myproject As Engine
+    Dim myproject As Engine_2
     Dim LibProtector As CExpire
 
     Public Sub New()
@@ -151,7 +151,7 @@ Public Class Form1
         interval = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "Interval")
         boost = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "Boost")
         Tray = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "Tray")
-        mode = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "Tray")
+        mode = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "XtraMode")
         UserID = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\", "UserID")
         Key = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\", "Key")
         NewController.smart = registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\config", "Smart")

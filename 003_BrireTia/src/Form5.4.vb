@@ -25,7 +25,7 @@ Partial Public Class Form5
             TextBox1.Text = " Active Warp is Disabled "
         End If
         'Registry
-        registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "BoostFor", boostfor)
+        registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "BoostFor", boostfor)
 
 
     End Sub
@@ -38,7 +38,7 @@ Partial Public Class Form5
             CheckBox5.CheckState = CheckState.Unchecked
             mode = 1
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "XtraMode", mode)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "XtraMode", mode)
 
         End If
 
@@ -50,7 +50,7 @@ Partial Public Class Form5
             CheckBox4.CheckState = CheckState.Unchecked
             mode = 0
             ' registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "XtraMode", mode)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "XtraMode", mode)
 
 
         End If
@@ -62,12 +62,12 @@ Partial Public Class Form5
         If Me.CheckBox3.CheckState = CheckState.Checked Then
             NewController.smart = True
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "Smart", NewController.smart)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Smart", NewController.smart)
             TextBox1.Text = " Warnning Enabling Smart detection : not all the games are running smoothley in this mode "
         Else
             NewController.smart = False
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "Smart", NewController.smart)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Smart", NewController.smart)
 
 
             TextBox1.Text = " "
@@ -88,7 +88,7 @@ Partial Public Class Form5
             NewController.useUserList = False
         End If
         'Registry
-        registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "useUserList", NewController.useUserList)
+        registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "useUserList", NewController.useUserList)
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
@@ -104,11 +104,11 @@ Partial Public Class Form5
             lists.Add(UCase(CheckedListBox1.CheckedItems(Listindex)))
 
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config\\list", CStr(Listindex), CheckedListBox1.CheckedItems(Listindex))
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config\\list", CStr(Listindex), CheckedListBox1.CheckedItems(Listindex))
 
         Next
         'Registry
-        registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config\\list", "SizeList", Listindex)
+        registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config\\list", "SizeList", Listindex)
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
@@ -126,7 +126,7 @@ Partial Public Class Form5
     'System Calculation Function
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, _
-                      ByVal e As System.EventArgs)
+                      ByVal e As System.EventArgs) Handles Timer1.Tick
         Const Normal As Boolean = True
 
 
@@ -401,14 +401,14 @@ l0:
             Timer2.Enabled = True
 
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "Boost", boost)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Boost", boost)
         Else
             MenuItem30.Checked = True
             Timer2.Enabled = False
             boost = 0
             CheckBox1.CheckState = CheckState.Unchecked
             'registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "Boost", boost)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Boost", boost)
 
         End If
 l0:
@@ -431,23 +431,23 @@ l0:
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         x = 1
         User = New PS_Enc.KeyGen
-        If TextBox1.Text <> "" Then
+        If TextBox3.Text <> "" Then
             ' This derivation must match Verify character for character, or keys stored here
             ' will fail at the next checkstatus.
             User.generateKey(TextBox3.Text & "xtra" & Chr(x + Asc(10 / Math.Sin(CDbl(x))) * Math.Exp(x)))
 
             If String.Compare(User.outputString(), TextBox2.Text) = 0 Then
                 'Registry
-                registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\", "UserID", TextBox3.Text)
-                registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\", "Key", User.outputString())
+                registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\", "UserID", TextBox3.Text)
+                registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\", "Key", User.outputString())
                 MsgBox("Done -> press ok to restart , Please run again the application")
                 End
             Else
                 ' A failed attempt overwrites any stored UserID and Key with "Null".
                 MsgBox("Please try again !")
                 'Registry
-                registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\", "UserID", "Null")
-                registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\", "Key", "Null")
+                registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\", "UserID", "Null")
+                registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\", "Key", "Null")
             End If
         End If
 
@@ -610,7 +610,7 @@ L0:
             isset = False
 
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "windows", windows)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "windows", windows)
 
         Else
             windows = False
@@ -622,7 +622,7 @@ L0:
             isset = False
 
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "windows", windows)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "windows", windows)
 
         End If
 
@@ -726,14 +726,14 @@ l0:         MsgBox("Failed to Kill" & p.ProcessName)
         On Error GoTo l0
         If CheckBox9.CheckState = CheckState.Checked Then
             CheckRespond = True
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "CheckRespond", CheckRespond)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "CheckRespond", CheckRespond)
 
             RespondController = New RespondEngine
 
         Else
             CheckRespond = False
             'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "CheckRespond", CheckRespond)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "CheckRespond", CheckRespond)
 
             ' CheckRespond and RespondController change together. calcualte tests for Nothing,
             ' and BuildPie relies on the flag.
@@ -746,14 +746,14 @@ l0:
     Private Sub CheckBox8_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox8.CheckedChanged
         If CheckBox8.CheckState = CheckState.Checked Then
 
-            'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "tray", Tray)
             Tray = 1
+            'Registry
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "tray", Tray)
         Else
 
-            'Registry
-            registry.RegSetKeyValue("Software\\XtraToolZ\\xtrawarp\\Config", "tray", Tray)
             Tray = 0
+            'Registry
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "tray", Tray)
             System.GC.Collect()
         End If
     End Sub
