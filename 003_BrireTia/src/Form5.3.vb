@@ -79,9 +79,9 @@ Partial Public Class Form5
         Me.Visible = False
         GC.Collect()
         Tray = 1
-        ' Registry value names are not case sensitive, so "tray" here is the same value that
-        ' getRegistry reads as "Tray" under "config".
-        registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "tray", Tray)
+        ' Written as "Tray", the name getRegistry reads under "config": Windows compares value names
+        ' without case, but Mono's registry does not.
+        registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Tray", Tray)
     End Sub
     ''' <summary>
     ''' ListBox1 gets running or user-listed programs that are not on the auto-close list. ListBox2
@@ -270,8 +270,6 @@ Partial Public Class Form5
         ' actions.
         getRegistry()
 
-        checkstatus()
-
         init_tooltips()
         set_defaults()
         init_editor()
@@ -290,6 +288,10 @@ Partial Public Class Form5
         Me.TextBox6.Text = TextBox6.Text & vbCrLf & "Clear Mem :" & GC.GetTotalMemory(False).ToString & " Bytes"
 
         NotifyIcon2.Visible = True
+
+        ' The trial check comes last, so that nothing above (set_defaults' boost, the tray icon)
+        ' turns the cycle back on once it has expired.
+        checkstatus()
 
     End Sub
 

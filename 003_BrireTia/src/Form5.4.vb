@@ -748,12 +748,12 @@ l0:
 
             Tray = 1
             'Registry
-            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "tray", Tray)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Tray", Tray)
         Else
 
             Tray = 0
             'Registry
-            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "tray", Tray)
+            registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Tray", Tray)
             System.GC.Collect()
         End If
     End Sub

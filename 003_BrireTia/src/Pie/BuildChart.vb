@@ -1,7 +1,7 @@
 Namespace Pie
 
     ''' <summary>
-    ''' Renders the pie, title, shadow, outlines and key onto a new 24-bit bitmap. The caller owns
+    ''' Renders the pie, title, shadow, outlines and key onto a new 32-bit bitmap. The caller owns
     ''' the returned bitmap.
     ''' </summary>
     Public Class BuildChart
@@ -27,14 +27,14 @@ Namespace Pie
 
             If PieChart.DisplayKey = True Then
                 If PieChart.KeyLocation = baseProperties.Location.Right Then
-                    bmap = New Bitmap(PieChart.Width + 300, PieChart.Height + 50, Imaging.PixelFormat.Format24bppRgb)
+                    bmap = New Bitmap(PieChart.Width + 300, PieChart.Height + 50, Imaging.PixelFormat.Format32bppArgb)
                 ElseIf PieChart.KeyLocation = baseProperties.Location.bottom Then
                     ' The bottom key adds KeyFontSize + 15 pixels of height per piece. For
                     ' example, 4 pieces at size 10 add 100 pixels.
-                    bmap = New Bitmap(PieChart.Width + 195, PieChart.Height + (PiePieces.Length * (PieChart.KeyFontSize + 15)), Imaging.PixelFormat.Format24bppRgb)
+                    bmap = New Bitmap(PieChart.Width + 195, PieChart.Height + (PiePieces.Length * (PieChart.KeyFontSize + 15)), Imaging.PixelFormat.Format32bppArgb)
                 End If
             Else
-                bmap = New Bitmap(PieChart.Width + 25, PieChart.Height + 100, Imaging.PixelFormat.Format24bppRgb)
+                bmap = New Bitmap(PieChart.Width + 25, PieChart.Height + 100, Imaging.PixelFormat.Format32bppArgb)
             End If
 
             g = Graphics.FromImage(bmap)

@@ -1,0 +1,14 @@
+Imports System.ServiceProcess
+
+Public Class ServiceTests
+
+    <Fact>
+    Public Sub StopListStopsTheServicesOfItsLevelAndCountsAll()
+        IO.File.WriteAllLines(ServiceController.ServicesFile, New String() {"Alerter", "Themes", "Net Logon", "Telnet", "Print Spooler"})
+        Dim services As New BrireTia.Service
+        services.StopList(1)
+        Assert.Equal(5, services.Total_Services)
+        Assert.Equal(2, services.Service_counter)
+        Assert.Equal(New String() {"Alerter" & vbTab & "stopped", "Themes", "Net Logon" & vbTab & "stopped", "Telnet", "Print Spooler"}, IO.File.ReadAllLines(ServiceController.ServicesFile))
+    End Sub
+End Class
