@@ -4,7 +4,7 @@
 #   ./build.sh test                    build, then run all tests (own HOME, own PID namespace, Xvfb)
 #   ./build.sh start RunFromSetup PROGRAM [ARGS...]
 #   ./build.sh start BrireTia          (in its own PID namespace, after the installer stand-in)
-set -e
+set -eo pipefail
 cd "$(dirname "$0")"
 ROOT=$PWD
 OUT=bin/Debug/net48

@@ -103,12 +103,29 @@ Public Class Engine_2
     End Sub
 
     ''' <summary>
-    ''' Rescans; once no monitored process runs, the engine is no longer busy and recovers.
+    ''' Rescans the monitored names; once none runs any more, the engine is no longer busy and
+    ''' recovers, and a game that ran is dead. It adds no name: only Core's passes do.
     ''' </summary>
     Public Sub checkthelist()
-        Dim wasbusy As Boolean = isbusy
-        donewmonitorlist()
-        If wasbusy And Not isbusy Then recover = True
+        Dim proc As Process
+        Dim name As String
+        Dim monitored As Boolean = False
+        Dim gamerunning As Boolean = False
+        For Each proc In Process.GetProcesses()
+            name = UCase(proc.ProcessName)
+            If myMonitorList.Contains(name) Then
+                monitored = True
+                If myLib.GamesProcHash.Contains(name) Then gamerunning = True
+            End If
+        Next
+        If game And Not gamerunning Then
+            game = False
+            gameisdead = True
+        End If
+        If isbusy And Not monitored Then
+            isbusy = False
+            recover = True
+        End If
     End Sub
 
     Public Sub BoostFor()

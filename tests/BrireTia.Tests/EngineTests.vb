@@ -48,6 +48,9 @@ Public Class EngineTests
         Try
             Dim engine As New Engine_2 With {.smart = True, .useUserList = True}
             engine.getUserList()
+            ' Timer3's rescan leaves a new process to Core's next pass.
+            engine.checkthelist()
+            Assert.False(engine.isbusy)
             engine.donewmonitorlist()
             Assert.Equal(New Object() {"QUAKE3"}, engine.myMonitorList.ToArray())
             engine.setMonitorProcess()
