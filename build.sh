@@ -2,8 +2,9 @@
 # Builds every part and the stand-ins in stubs/, runs the tests, or starts a program.
 #   ./build.sh                         build everything
 #   ./build.sh test                    build, then run all tests (own HOME, own PID namespace, Xvfb)
-#   ./build.sh start RunFromSetup PROGRAM [ARGS...]
-#   ./build.sh start BrireTia          (in its own PID namespace, after the installer stand-in)
+#   ./build.sh start RunFromSetup PROGRAM [ARGS...]   build, then start the launcher
+#   ./build.sh start BrireTia          build, then start it in its own PID namespace after the
+#                                      installer stand-in
 set -eo pipefail
 cd "$(dirname "$0")"
 ROOT=$PWD
@@ -44,6 +45,7 @@ test)
     exit $status
     ;;
 start)
+    build
     program=$2
     shift 2
     case "$program" in
