@@ -21,10 +21,9 @@ build() {
     dotnet build BrireTia.slnx -nologo -v q -clp:NoSummary
 }
 
-# Runs the command under Xvfb when there is no display.
-display() {
-    if [ -z "$DISPLAY" ]; then xvfb-run -a "$@"; else "$@"; fi
-}
+# Xvfb when there is no display.
+XVFB=()
+[ -n "$DISPLAY" ] || XVFB=(xvfb-run -a)
 
 case "$1" in
 "")
@@ -36,8 +35,7 @@ test)
     export HOME=$(mktemp -d)
     mono stubs/InstallKeys/$OUT/InstallKeys.exe
     status=0
-    unshare --pid --fork --mount-proc bash -c 'source "$0"; display "$@"' <(declare -f display) \
-        mono "$runner" tests/Libs.Tests/$OUT/Libs.Tests.dll tests/BrireTia.Tests/$OUT/BrireTia.Tests.dll \
+    "${XVFB[@]}" unshare --pid --fork --mount-proc mono "$runner" tests/Libs.Tests/$OUT/Libs.Tests.dll tests/BrireTia.Tests/$OUT/BrireTia.Tests.dll \
         -noshadow -parallel none | tee "$HOME/test.log" || status=$?
     grep -E "^=== TEST EXECUTION SUMMARY|Total:" "$HOME/test.log" >/dev/null || status=1
     awk '/Total: / { gsub(",", ""); for (i = 1; i < NF; i++) { if ($i == "Total:") t += $(i+1); if ($i == "Failed:" || $i == "Errors:") f += $(i+1) } }
@@ -50,12 +48,11 @@ start)
     shift 2
     case "$program" in
     RunFromSetup)
-        display mono 001_RunFromSetup/src/$OUT/RunFromSetup.exe "$@"
+        "${XVFB[@]}" mono 001_RunFromSetup/src/$OUT/RunFromSetup.exe "$@"
         ;;
     BrireTia)
         mono stubs/InstallKeys/$OUT/InstallKeys.exe
-        unshare --pid --fork --mount-proc bash -c 'source "$0"; display "$@"' <(declare -f display) \
-            mono 003_BrireTia/src/$OUT/BrireTia.exe "$@"
+        "${XVFB[@]}" unshare --pid --fork --mount-proc mono 003_BrireTia/src/$OUT/BrireTia.exe "$@"
         ;;
     *)
         echo "start RunFromSetup PROGRAM [ARGS...] | start BrireTia" >&2

@@ -72,9 +72,6 @@ Partial Class Form1
         Me.MenuItem20 = New MenuItem("-")
         Me.MenuItem30 = New MenuItem("Pause Boost")
         Me.MenuItem21 = New MenuItem("-")
-        Me.MenuItem4 = New MenuItem("-")
-        Me.MenuItem33 = New MenuItem("-")
-        Me.MenuItem34 = New MenuItem("-")
         Me.MenuItem31 = New MenuItem("Exit")
         Me.ContextMenu1 = New ContextMenu(New MenuItem() {MenuItem32, MenuItem7, MenuItem20, MenuItem30, MenuItem21, MenuItem31})
 
