@@ -55,7 +55,12 @@ Public Class Engine_2
         office_counter = 0
         game = False
         For Each proc In Process.GetProcesses()
-            name = UCase(proc.ProcessName)
+            ' A process that ends or refuses while it is read is skipped.
+            Try
+                name = UCase(proc.ProcessName)
+            Catch
+                Continue For
+            End Try
             If useUserList And UserList.Contains(name) Then Continue For
             If myLib.GamesProcHash.Contains(name) Then
                 games_counter = games_counter + 1
@@ -107,6 +112,8 @@ Public Class Engine_2
     ''' recovers, and a game that ran is dead. It adds no name: only Core's passes do.
     ''' </summary>
     Public Sub checkthelist()
+        ' A process that ends or refuses while it is read is skipped.
+        On Error Resume Next
         Dim proc As Process
         Dim name As String
         Dim monitored As Boolean = False

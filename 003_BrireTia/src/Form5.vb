@@ -212,6 +212,8 @@ Partial Public Class Form5
     ''' Drops the names no longer running, so RunUserList sets a program started again.
     ''' </summary>
     Private Sub UpdateUserPriorityCache()
+        ' A process that ends or refuses while it is read is skipped.
+        On Error Resume Next
         Dim running As New ArrayList
         Dim proc As Process
         Dim name As Object

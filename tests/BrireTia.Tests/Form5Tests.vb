@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Microsoft.Win32
 
 Public Class Form5Tests
@@ -54,6 +55,27 @@ Public Class Form5Tests
             End Using
         Finally
             EndAll(game)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheScansGoOnWhileProcessesStartAndEndAroundThem()
+        Dim game As Process = StartNamed("quake3")
+        Dim churn As Process = Nothing
+        Try
+            Using form As BrireTia.Form5 = OpenForm5()
+                churn = Process.Start("/bin/sh", "-c ""while :; do /bin/true; done""")
+                Dim engine As BrireTia.Engine_2 = Field(form, "NewController")
+                Dim timer3 As MethodInfo = form.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance)
+                For i As Integer = 1 To 100
+                    engine.donewmonitorlist()
+                    Assert.True(engine.game)
+                    timer3.Invoke(form, New Object() {Nothing, EventArgs.Empty})
+                Next
+            End Using
+        Finally
+            EndAll(game)
+            If churn IsNot Nothing Then EndAll(churn)
         End Try
     End Sub
 
