@@ -253,7 +253,9 @@ Partial Public Class Form5
         UserList = New ArrayList
         NotifyIcon2.Visible = True
         listSize = 0
-        NewUserList = False
+        ' Timer2 reads the saved exclude list into the engine before each cycle while this is set,
+        ' so the list is in force from the first cycle and again after each Save.
+        NewUserList = True
         MemoryTimer.Enabled = True
         BuildPie()
         ' Only TabPage1, the statistics page, is left in place at start.
@@ -460,6 +462,7 @@ os:
         Else
             CheckBox3.CheckState = CheckState.Unchecked
         End If
+        CheckBox6.Checked = NewController.useUserList
         ' Enable is set above when the level is not zero.
         If ServiceControl.Enable Then
             ServiceControl.StopList(ServiceControl.level)

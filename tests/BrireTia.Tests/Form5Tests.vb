@@ -113,15 +113,37 @@ Public Class Form5Tests
         End Using
         Using form As BrireTia.Form5 = OpenForm5()
             Assert.Equal(3000, form.Timer2.Interval)
-            For Each box As CheckBox In {form.CheckBox1, form.CheckBox2, form.CheckBox3, form.CheckBox4, form.CheckBox7, form.CheckBox8, form.CheckBox9}
+            For Each box As CheckBox In {form.CheckBox1, form.CheckBox2, form.CheckBox3, form.CheckBox4, form.CheckBox6, form.CheckBox7, form.CheckBox8, form.CheckBox9}
                 Assert.True(box.Checked, box.Text)
             Next
-            ' The exclude-list switch comes back to the engine, which set_defaults does not show.
-            Assert.True(CType(Field(form, "NewController"), BrireTia.Engine_2).useUserList)
             Assert.True(form.CheckedListBox1.CheckedItems.Contains("MYAPP"))
             Pump(1500)
             Assert.False(form.Visible)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheSavedExcludeListIsInForceRightAfterSaveAndAfterARestart()
+        SetConfig("Boost", 1)
+        For Each restart As Boolean In {False, True}
+            Using form As BrireTia.Form5 = OpenForm5()
+                If Not restart Then
+                    form.CheckBox6.Checked = True
+                    form.TextBox4.Text = "quake3"
+                    Click(form.Button9)
+                    Click(form.Button10)
+                End If
+                Dim excluded As Process = StartNamed("quake3")
+                Dim game As Process = StartNamed("war3")
+                Try
+                    Pump(3000)
+                    Assert.Equal(ProcessPriorityClass.AboveNormal, PriorityOf(game))
+                    Assert.NotEqual(ProcessPriorityClass.AboveNormal, PriorityOf(excluded))
+                Finally
+                    EndAll(excluded, game)
+                End Try
+            End Using
+        Next
     End Sub
 
     <Fact>
