@@ -14,8 +14,6 @@ Public Class Service
 
     '*****************************************************************************************
     Public Sub init_lists_3()
-        ' Unlike levels 1 and 2, this starts a new list, so names from earlier calls are
-        ' dropped.
         FullList = New ArrayList
         FullList.Add("Routing and Remote Access")
         FullList.Add("Alerter")
@@ -68,7 +66,7 @@ Public Class Service
     End Sub
 
     ''' <summary>
-    ''' Appends without clearing, so names from earlier calls stay in the list.
+    ''' Adds level 2's names to the list that StopList has emptied.
     ''' </summary>
     Public Sub init_lists_2()
         FullList.Add("Alerter")
@@ -99,7 +97,7 @@ Public Class Service
         FullList.Add("Computer Browser")
     End Sub
     ''' <summary>
-    ''' Appends without clearing, like level 2.
+    ''' Adds level 1's names, like level 2.
     ''' </summary>
     Public Sub init_lists_1()
         FullList.Add("Alerter")
@@ -124,8 +122,10 @@ Public Class Service
 
     '*****************************************************************************************
     Public Sub StopList(ByVal Level As Integer)
-        ' Any level other than 1, 2 or 3 adds no names, and only names left from earlier calls
-        ' are stopped.
+        ' Each call stops the names of its level alone and counts them alone; any level other
+        ' than 1, 2 or 3 stops nothing.
+        FullList = New ArrayList
+        Service_counter = 0
         Select Case Level
             Case 1
                 init_lists_1()
@@ -144,8 +144,7 @@ Public Class Service
         For Each x In Service
             ' ArrayList.Contains uses an exact, case-sensitive comparison against ServiceName.
             If FullList.Contains(x.ServiceName) Then
-                ' Counted before Stop is attempted, so failed stops are included. The counter
-                ' is never reset here and accumulates across calls.
+                ' Counted before Stop is attempted, so failed stops are included.
                 Service_counter = Service_counter + 1
                 x.Stop()
             End If

@@ -3,9 +3,14 @@ Imports System.ServiceProcess
 Public Class ServiceTests
 
     <Fact>
-    Public Sub StopListStopsTheServicesOfItsLevelAndCountsAll()
-        IO.File.WriteAllLines(ServiceController.ServicesFile, New String() {"Alerter", "Themes", "Net Logon", "Telnet", "Print Spooler"})
+    Public Sub StopListStopsTheServicesOfItsLevelOnlyAndCountsThatCallAlone()
+        Dim installed As String() = {"Alerter", "Themes", "Net Logon", "Telnet", "Print Spooler"}
         Dim services As New BrireTia.Service
+        IO.File.WriteAllLines(ServiceController.ServicesFile, installed)
+        services.StopList(2)
+        Assert.Equal(3, services.Service_counter)
+        ' With every service running again, a lower level stops its own names alone.
+        IO.File.WriteAllLines(ServiceController.ServicesFile, installed)
         services.StopList(1)
         Assert.Equal(5, services.Total_Services)
         Assert.Equal(2, services.Service_counter)
