@@ -157,7 +157,9 @@ Partial Public Class Form5
     ''' name once and uppercased.
     ''' </summary>
     Public Sub init_editor()
-
+        ' A process that ends or refuses while it is read is skipped: Form5_Load, which calls
+        ' this before its trial check, has no handler.
+        On Error Resume Next
         tempList = New ArrayList
         UserList = New ArrayList
         Engine_Object = New Engine_2
@@ -271,6 +273,15 @@ Partial Public Class Form5
         ' Settings are loaded first, because set_defaults turns them into checkbox states and
         ' actions.
         getRegistry()
+        ' An expired, unregistered start shows the lock page whatever Tray says, and runs no
+        ' saved start action and no cache upkeep.
+        If LibProtector.HasExpired And Not Verify(UserID, Key) Then
+            Tray = 0
+            idle = False
+            ServiceControl.level = 0
+        Else
+            CacheTimer.Enabled = True
+        End If
 
         init_tooltips()
         set_defaults()

@@ -238,7 +238,6 @@ Partial Public Class Form5
         MemoryTimer.Interval = 1000
         CacheTimer = New Timer(Me.components)
         CacheTimer.Interval = 10000
-        CacheTimer.Enabled = True
 
         ToolTip1 = New ToolTip(Me.components)
         ToolTip2 = New ToolTip(Me.components)

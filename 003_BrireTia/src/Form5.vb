@@ -113,7 +113,7 @@ Partial Public Class Form5
     Dim ActivateShutDown As Boolean
     Dim idle As Boolean
     Dim ServiceControl As Service
-    Dim CacheControl As New CacheEngine
+    Dim CacheControl As CacheEngine
     Dim cpu As Cpu
     Dim OS As OperatingSystem
     Dim Vs As Version

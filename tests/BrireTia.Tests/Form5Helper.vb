@@ -7,12 +7,17 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Module Form5Helper
     Public Const CONFIG_KEY As String = "Software\ObtaVio\xtrawarp\Config"
+    ''' <summary>
+    ''' The trial's key (the program's own CLSID), where its first start is recorded.
+    ''' </summary>
+    Public Const TRIAL_KEY As String = "Software\Classes\CLSID\{8148F2BA-8DA1-4a77-89DB-BE0173022E47}"
     Public DialogsClosed As Integer
 
     ''' <summary>
-    ''' Gives the program a registry as the installer leaves it, with no settings saved.
+    ''' Gives the program a registry as the installer leaves it, with no settings saved and a new trial.
     ''' </summary>
     Public Sub ResetRegistry()
+        Registry.CurrentUser.DeleteSubKeyTree(TRIAL_KEY, False)
         Registry.CurrentUser.DeleteSubKeyTree("Software\ObtaVio", False)
         Registry.CurrentUser.DeleteSubKeyTree("Software\Microsoft\Windows\CurrentVersion\Run", False)
         InstallKeys.Program.Main()

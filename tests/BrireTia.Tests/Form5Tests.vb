@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports Microsoft.Win32
+Imports System.ServiceProcess
 
 Public Class Form5Tests
 
@@ -15,7 +16,7 @@ Public Class Form5Tests
     ''' Moves the trial's first start back by the given days (the trial key is the program's own).
     ''' </summary>
     Private Shared Sub FirstStartDaysAgo(ByVal days As Integer)
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Classes\CLSID\{8148F2BA-8DA1-4a77-89DB-BE0173022E47}")
+        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(TRIAL_KEY)
             key.SetValue("IXServer32", DateTime.Today.AddDays(-days).ToString("yyyy-MM-dd"))
         End Using
     End Sub
@@ -61,10 +62,11 @@ Public Class Form5Tests
     <Fact>
     Public Sub TheScansGoOnWhileProcessesStartAndEndAroundThem()
         Dim game As Process = StartNamed("quake3")
-        Dim churn As Process = Nothing
+        Dim churn As Process = Process.Start("/bin/sh", "-c ""while :; do /bin/true; done""")
         Try
             Using form As BrireTia.Form5 = OpenForm5()
-                churn = Process.Start("/bin/sh", "-c ""while :; do /bin/true; done""")
+                ' The start scans too, and goes on to its trial check.
+                Assert.Equal(" Days Left :30", form.Label10.Text)
                 Dim engine As BrireTia.Engine_2 = Field(form, "NewController")
                 Dim timer3 As MethodInfo = form.GetType().GetMethod("Timer3_Tick", BindingFlags.NonPublic Or BindingFlags.Instance)
                 For i As Integer = 1 To 100
@@ -74,29 +76,42 @@ Public Class Form5Tests
                 Next
             End Using
         Finally
-            EndAll(game)
-            If churn IsNot Nothing Then EndAll(churn)
+            EndAll(churn, game)
         End Try
     End Sub
 
     <Fact>
     Public Sub TheTrialPageComesAtFiveDaysLeftAndAfterExpiryOnlyAboutRemains()
+        SetConfig("Tray", 1)
+        SetConfig("idle", "True")
+        SetConfig("ServiceControl", 1)
+        IO.File.WriteAllLines(ServiceController.ServicesFile, New String() {"Alerter"})
         FirstStartDaysAgo(26)
         Using form As BrireTia.Form5 = OpenForm5()
             Assert.Equal(" Days Left :4", form.Label10.Text)
             Assert.Equal(New TabPage() {form.TabPage1, form.TabPage6}, Pages(form))
+            Assert.Equal(New String() {"Alerter" & vbTab & "stopped"}, IO.File.ReadAllLines(ServiceController.ServicesFile))
         End Using
-        ' Expired with boost saved on: no start turns the cycle on.
+        ' Expired with boost and the start actions saved: no start turns the cycle on or runs
+        ' them, and the lock page shows although Tray is saved.
+        IO.File.WriteAllLines(ServiceController.ServicesFile, New String() {"Alerter"})
         FirstStartDaysAgo(31)
         SetConfig("Boost", 1)
+        Pump(1500)
+        Dim log As String = StubsLog()
         Using form As BrireTia.Form5 = OpenForm5()
             Assert.Equal(" Days Left :0", form.Label10.Text)
             Assert.Equal(New TabPage() {form.TabPage6}, Pages(form))
             Assert.False(form.ListView1.Enabled)
             Assert.False(form.Timer2.Enabled)
+            Assert.False(form.CacheTimer.Enabled)
             Pump(1500)
             Assert.False(form.Timer1.Enabled)
+            Assert.True(form.Visible)
+            Assert.True(form.Button6.Visible)
         End Using
+        Assert.Equal(log, StubsLog())
+        Assert.Equal(New String() {"Alerter"}, IO.File.ReadAllLines(ServiceController.ServicesFile))
     End Sub
 
     <Fact>
