@@ -1,5 +1,5 @@
-Imports System.Reflection
 Imports Microsoft.Win32
+Imports System.Reflection
 Imports System.ServiceProcess
 
 Public Class Form5Tests
@@ -97,6 +97,7 @@ Public Class Form5Tests
         IO.File.WriteAllLines(ServiceController.ServicesFile, New String() {"Alerter"})
         FirstStartDaysAgo(31)
         SetConfig("Boost", 1)
+        ' The trial start's idle tasks are logged first.
         Pump(1500)
         Dim log As String = StubsLog()
         Using form As BrireTia.Form5 = OpenForm5()
