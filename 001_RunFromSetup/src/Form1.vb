@@ -31,8 +31,9 @@ Partial Public Class Form1
         cmds = Environment.GetCommandLineArgs()
         If cmds.Length > 2 Then
             For ctr = 2 To cmds.Length - 1
-                ' Quotes are already stripped, so an argument "a b" reaches the target as two
-                ' arguments.
+                ' Quotes are already stripped, so an argument with a space is quoted again to
+                ' reach the target as one argument.
+                If cmds(ctr).Contains(" ") Then cmds(ctr) = """" & cmds(ctr) & """"
                 cmdLine &= cmds(ctr) & " "
             Next
         End If
