@@ -55,10 +55,10 @@ namespace GalteTec
                 // A missing sub-key makes OpenSubKey return null, and the dereference here throws;
                 // the catch turns that into the same null result as a missing value, so callers
                 // cannot tell the two apart.
-                value = key.GetValue(strValKey);
-                // Close is skipped when GetValue throws, leaving the handle to be released by
-                // finalization.
-                key.Close();
+                // The key is closed also when GetValue throws.
+                using (key) {
+                    value = key.GetValue(strValKey);
+                }
                 return value;
             }
             catch (Exception ex)
@@ -86,8 +86,10 @@ namespace GalteTec
                 // OpenSubKey does not create the key, so writing under a sub-key that does not yet
                 // exist yields null here and the method returns false instead of creating it.
                 key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strSubKey, true);
-                key.SetValue(strValKey, objVal);
-                key.Close();
+                // The key is closed also when SetValue throws.
+                using (key) {
+                    key.SetValue(strValKey, objVal);
+                }
                 return true;
             }
             catch (Exception ex)
@@ -117,8 +119,9 @@ namespace GalteTec
                 // The cast throws InvalidCastException when the entry exists but is not a string
                 // (for example a DWORD), so a non-string entry reports false through the catch,
                 // not true.
-                objValKey = (string)regKey.GetValue(strAppName);
-                regKey.Close();
+                using (regKey) {
+                    objValKey = (string)regKey.GetValue(strAppName);
+                }
                 if (objValKey == null){
                     return false;
                 } else {
@@ -150,16 +153,18 @@ namespace GalteTec
                 key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(KEY_RUN, true);
                 // Only the exact empty string removes the entry; a null strAppFile takes the write
                 // branch, where SetValue rejects null and the call returns false.
-                if(strAppFile == "") {
-                    Trace.WriteLine("[] RegUtils::RegSetRunStatus() - deleting sub-key");
-                    // DeleteValue(name) throws when the entry does not exist, so turning off an
-                    // entry that is already absent returns false rather than true.
-                    key.DeleteValue(strAppName);
-                } else {
-                    Trace.WriteLine("[] RegUtils::RegSetRunStatus() - writing sub-key");
-                    key.SetValue(strAppName, strAppFile);
+                // The key is closed also when DeleteValue or SetValue throws.
+                using (key) {
+                    if(strAppFile == "") {
+                        Trace.WriteLine("[] RegUtils::RegSetRunStatus() - deleting sub-key");
+                        // DeleteValue(name) throws when the entry does not exist, so turning off an
+                        // entry that is already absent returns false rather than true.
+                        key.DeleteValue(strAppName);
+                    } else {
+                        Trace.WriteLine("[] RegUtils::RegSetRunStatus() - writing sub-key");
+                        key.SetValue(strAppName, strAppFile);
+                    }
                 }
-                key.Close();
                 return true;
             }
             catch (Exception ex) {
