@@ -183,16 +183,19 @@ Public Class RealTime_Graph
                 mover = mover + intDivision
             End If
             ' One sample is kept per 2 pixels, so a 200-pixel-wide control holds 100 samples. Once
-            ' full, the oldest is shifted out and the newest overwrites the last slot.
-            If values.Count < Width / intDivision Then
-                values.Add(mValue)
-            Else
-                Dim i As Integer
-                For i = 0 To values.Count - 2
-                    values(i) = values(i + 1)
-                Next
-                values(values.Count - 1) = mValue
-            End If
+            ' full, the oldest is shifted out and the newest overwrites the last slot. The lock
+            ' keeps OnResize from dropping samples in the middle of the shift.
+            SyncLock values
+                If values.Count < Width / intDivision Then
+                    values.Add(mValue)
+                Else
+                    Dim i As Integer
+                    For i = 0 To values.Count - 2
+                        values(i) = values(i + 1)
+                    Next
+                    values(values.Count - 1) = mValue
+                End If
+            End SyncLock
             Invalidate()
             System.Threading.Thread.Sleep(CInt(mRefresh))
         End While
@@ -246,6 +249,7 @@ Public Class RealTime_Graph
             (Me.Maximum - Me.UpperRange) / (Me.Maximum - Me.Minimum) * Me.Height, _
              Me.Width, (Me.UpperRange - Me.LowerRange) / (Me.Maximum - Me.Minimum) * Me.Height)
         pevent.Graphics.FillRectangle(br, r)
+        br.Dispose()
     End Sub
 
 
@@ -261,9 +265,11 @@ Public Class RealTime_Graph
         MyBase.OnResize(e)
         ' Shrinking the control drops the oldest samples, so a 100-pixel width keeps the newest
         ' 50.
-        If values.Count > Width / intDivision Then
-            values.RemoveRange(0, values.Count - CInt(Width / intDivision))
-        End If
+        SyncLock values
+            If values.Count > Width / intDivision Then
+                values.RemoveRange(0, values.Count - CInt(Width / intDivision))
+            End If
+        End SyncLock
     End Sub
 
 End Class

@@ -111,6 +111,20 @@ Public Class Form5HandlerTests
             Assert.Matches("^Memory Load : \d+ %$", form.Label27.Text)
             Assert.InRange(CType(Field(form, "MemGraph"), track.RealTime_Graph).Value, 1, 100)
         End Using
+        ' The graph is narrowed while its thread shifts a full row of a million samples.
+        Using graph As New track.RealTime_Graph With {.Width = 2000000}
+            Dim samples As ArrayList = CType(Field(graph, "values"), ArrayList)
+            SyncLock samples
+                samples.AddRange(New Integer(999999) {})
+            End SyncLock
+            graph.RefreshingTime = track.RealTime_Graph.eRefresh.Running
+            Threading.Thread.Sleep(1100)
+            For width As Integer = 1990000 To 1000000 Step -10000
+                graph.Width = width
+                Threading.Thread.Sleep(5)
+            Next
+            Assert.True(CType(Field(graph, "oThread"), Threading.Thread).IsAlive)
+        End Using
         Dim cache As New BrireTia.CacheEngine
         Assert.True(cache.SetLimits(1024, 4096))
         Assert.False(cache.SetLimits(4096, 1024))
