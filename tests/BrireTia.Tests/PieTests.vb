@@ -41,6 +41,20 @@ Public Class PieTests
     End Sub
 
     <Fact>
+    Public Sub CountsItsPiecesAndAlsoWritesTheChartAsAJpeg()
+        Assert.Null(New PieChunkCollection().PieChunkArray)
+        Dim chart As PieChunkCollection = ThreePieces()
+        Assert.Equal(3, chart.Count)
+        Assert.Equal(3, chart.PieChunkArray.Length)
+        Using stream As New IO.MemoryStream
+            Dim image As Image = chart.Draw(stream)
+            Assert.Equal(Color.Blue.ToArgb(), CType(image, Bitmap).GetPixel(6 + chart.ChartBaseProperties.Width \ 2 - 20, 26 + chart.ChartBaseProperties.Height \ 2).ToArgb())
+            stream.Position = 0
+            Assert.Equal(image.Size, Image.FromStream(stream).Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADrawingThatThrowsGivesTheErrorBitmap()
         Dim chart As PieChunkCollection = ThreePieces()
         chart.ChartBaseProperties = Nothing

@@ -129,6 +129,7 @@ Namespace Pie
                     End If
                     ' Key rows are a fixed 15 pixels apart, whatever the key font size.
                     KeyYPos = KeyYPos + 15
+                    KeyFont.Dispose()
                 End If
                 ' The next slice starts where this one ended.
                 StartAngle = StartAngle + SweepAngle
@@ -158,12 +159,14 @@ Namespace Pie
         End Function
 
         ''' <summary>
-        ''' Renders the chart, saves it as a JPEG into retStream, then disposes the bitmap.
+        ''' Renders the chart, saves it as a JPEG into retStream, then disposes the bitmap and
+        ''' returns a copy of it, which the caller owns.
         ''' </summary>
         Overloads Function Draw(ByVal PieChart As ChartBaseProperties, ByVal PiePieces() As PieChunkProperties, ByVal retStream As IO.Stream)
             Dim bmap As Bitmap
             bmap = Draw(PieChart, PiePieces)
             bmap.Save(retStream, Imaging.ImageFormat.Jpeg)
+            Draw = bmap.Clone()
             bmap.Dispose()
         End Function
 

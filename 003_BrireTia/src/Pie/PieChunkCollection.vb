@@ -26,7 +26,7 @@ Namespace Pie
 
         Public ReadOnly Property PieChunkArray() As PieChunkProperties()
             Get
-                If pcArray.Length > 0 Then Return pcArray
+                If pcArray IsNot Nothing AndAlso pcArray.Length > 0 Then Return pcArray
             End Get
         End Property
 
@@ -53,7 +53,7 @@ Namespace Pie
             ' equals the old length.
             ReDim Preserve pcArray(PieChunks)
             pcArray(PieChunks) = pieChunk
-            lCount = PieChunks
+            lCount = pcArray.Length
             Return pcArray.Length
         End Function
 
