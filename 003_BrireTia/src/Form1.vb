@@ -101,6 +101,9 @@ Public Class Form1
         ' With no control box the window can't be closed from its title bar. Exits go through the
         ' menu items that restore priorities first.
         ControlBox = False
+        ' UserList Array
+        ' It must exist before getRegistry adds the stored entries to it.
+        UserList = New ArrayList
         ' getRegistry must run before SetDefaults, which builds the menus and timers from the
         ' fields it fills.
         getRegistry()
@@ -133,8 +136,6 @@ Public Class Form1
         ' Enable the Tray icon for the User to see
         NotifyIcon1.Visible = True
 
-        ' UserList Array
-        UserList = New ArrayList
         NotifyIcon2.Visible = False
         listSize = 0
         NewUserList = False
@@ -181,7 +182,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         ' Set Boost For 
-        If count = True Then
+        If boostfor = True Then
             MenuItem47.Checked = True
             MenuItem48.Checked = False
         Else
@@ -783,6 +784,7 @@ ErrorHandler:
 catcher:
         aboutwindows = New Form2
         aboutwindows.Label1.Text = BUILD_VERSION
+        aboutwindows.Register.Text = RegisterLabel
         aboutwindows.Visible = True
 
     End Sub
