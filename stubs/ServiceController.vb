@@ -1,7 +1,8 @@
 ' STAND-IN for the Windows service manager (System.ServiceProcess.ServiceController), which Mono
 ' does not have: GetServices throws NotImplementedException there. Compiled into BrireTia in place
 ' of Mono's assembly. The installed services are the lines of the plain file $HOME/services.txt,
-' one service name a line; Stop() marks that service's line with a tab and "stopped".
+' one service a line: its name, then a tab and its display name where that differs; Stop() marks
+' that service's line with a tab and "stopped".
 Imports System.IO
 
 Namespace Global.System.ServiceProcess
@@ -9,15 +10,21 @@ Namespace Global.System.ServiceProcess
     Public Class ServiceController
         Public Shared ReadOnly ServicesFile As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "services.txt")
         Private Const STOPPED As String = vbTab & "stopped"
-        Private ReadOnly mName As String
+        Private ReadOnly mLine As String
 
-        Private Sub New(ByVal name As String)
-            mName = name
+        Private Sub New(ByVal line As String)
+            mLine = line
         End Sub
 
         Public ReadOnly Property ServiceName() As String
             Get
-                Return mName
+                Return mLine.Split(ControlChars.Tab)(0)
+            End Get
+        End Property
+
+        Public ReadOnly Property DisplayName() As String
+            Get
+                Return mLine.Substring(mLine.LastIndexOf(ControlChars.Tab) + 1)
             End Get
         End Property
 
@@ -36,9 +43,9 @@ Namespace Global.System.ServiceProcess
         ''' </summary>
         Public Sub [Stop]()
             Dim lines() As String = File.ReadAllLines(ServicesFile)
-            Dim i As Integer = Array.IndexOf(lines, mName)
-            If i < 0 Then Throw New InvalidOperationException("Service " & mName & " is not running.")
-            lines(i) = mName & STOPPED
+            Dim i As Integer = Array.IndexOf(lines, mLine)
+            If i < 0 Then Throw New InvalidOperationException("Service " & ServiceName & " is not running.")
+            lines(i) = mLine & STOPPED
             File.WriteAllLines(ServicesFile, lines)
         End Sub
     End Class

@@ -142,8 +142,9 @@ Public Class Service
         ' Counts every installed service, not only the listed ones.
         Total_Services = Service.Length
         For Each x In Service
-            ' ArrayList.Contains uses an exact, case-sensitive comparison against ServiceName.
-            If FullList.Contains(x.ServiceName) Then
+            ' The lists hold display names. ArrayList.Contains uses an exact, case-sensitive
+            ' comparison against DisplayName.
+            If FullList.Contains(x.DisplayName) Then
                 ' Counted before Stop is attempted, so failed stops are included.
                 Service_counter = Service_counter + 1
                 x.Stop()

@@ -4,7 +4,8 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub StopListStopsTheServicesOfItsLevelOnlyAndCountsThatCallAlone()
-        Dim installed As String() = {"Alerter", "Themes", "Net Logon", "Telnet", "Print Spooler"}
+        ' Name, then display name where that differs; the lists hold display names.
+        Dim installed As String() = {"Alerter", "Themes", "Netlogon" & vbTab & "Net Logon", "TlntSvr" & vbTab & "Telnet", "Spooler" & vbTab & "Print Spooler"}
         Dim services As New BrireTia.Service
         IO.File.WriteAllLines(ServiceController.ServicesFile, installed)
         services.StopList(2)
@@ -14,6 +15,6 @@ Public Class ServiceTests
         services.StopList(1)
         Assert.Equal(5, services.Total_Services)
         Assert.Equal(2, services.Service_counter)
-        Assert.Equal(New String() {"Alerter" & vbTab & "stopped", "Themes", "Net Logon" & vbTab & "stopped", "Telnet", "Print Spooler"}, IO.File.ReadAllLines(ServiceController.ServicesFile))
+        Assert.Equal(New String() {"Alerter" & vbTab & "stopped", "Themes", installed(2) & vbTab & "stopped", installed(3), installed(4)}, IO.File.ReadAllLines(ServiceController.ServicesFile))
     End Sub
 End Class
