@@ -26,8 +26,8 @@ Public Class RespondEngine
                     notrespond.Remove(UCase(temp_process.ProcessName))
                     respondcounter = respondcounter - 1
                 Else
+                    ' Still hung: it keeps its one entry, so one recovery counts it down once.
                     temp_process.PriorityClass = ProcessPriorityClass.BelowNormal
-                    notrespond.Add(UCase(temp_process.ProcessName))
                 End If
             Else
                 If temp_process.Responding = responding Then
