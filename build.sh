@@ -16,7 +16,7 @@ export PATH=$ROOT/stubs/bin:$PATH
 build() {
     mkdir -p stubs/lib
     for lib in XtraCache XtraRam user32; do
-        gcc -Wall -shared -fPIC -O2 -o stubs/lib/lib$lib.so stubs/$lib.c -lpthread
+        gcc -Wall -shared -fPIC -O2 -o stubs/lib/lib$lib.so stubs/$lib.c -lpthread -lgdiplus
     done
     dotnet build BrireTia.slnx -nologo -v q -clp:NoSummary
 }

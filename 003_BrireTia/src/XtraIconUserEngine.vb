@@ -13,6 +13,11 @@ Public Class XtraIconUserEngine
 
     Public s As String
     Private myfon As Drawing.Font
+
+    <Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Public Sub New(ByVal Col1 As Drawing.Color, ByVal col2 As Drawing.Color, ByVal name As String)
         Cl1 = Col1
         cl2 = col2
@@ -33,8 +38,19 @@ Public Class XtraIconUserEngine
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         Dim MyPen As New Drawing.Pen(Cl1, 2)
         Dim MyBrush As New Drawing.SolidBrush(cl2)
-        g.DrawString(s, myfon, Myblack, -2, 2)
+        g.DrawString(s, myFont, Myblack, -2, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
+        ' The copy owns a handle of its own, so the one GetHicon made is destroyed here, and the
+        ' drawing objects with it.
+        Dim hIcon As IntPtr = Iconx.Handle
+        Iconx = CType(Iconx.Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
+        g.Dispose()
+        Bitmap.Dispose()
+        myFont.Dispose()
+        Myblack.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
         ' With no NotifyIcon passed, the icon is still built and kept in Iconx.
         If Not (ni Is Nothing) Then
@@ -68,8 +84,19 @@ Public Class XtraIconUserEngine
         Dim MyPen As New Drawing.Pen(Cl1, 2)
         Dim MyBrush As New Drawing.SolidBrush(cl2)
         Dim x1 As Integer = IconRes * x / 100
-        g.DrawString(s, myfon, Myblack, -1, 2)
+        g.DrawString(s, myFont, Myblack, -1, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
+        ' The copy owns a handle of its own, so the one GetHicon made is destroyed here, and the
+        ' drawing objects with it.
+        Dim hIcon As IntPtr = Iconx.Handle
+        Iconx = CType(Iconx.Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
+        g.Dispose()
+        Bitmap.Dispose()
+        myFont.Dispose()
+        Myblack.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
         If Not (ni Is Nothing) Then
 

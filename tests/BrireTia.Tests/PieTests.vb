@@ -55,6 +55,25 @@ Public Class PieTests
     End Sub
 
     <Fact>
+    Public Sub TheTrayIconsCarryTheirLabel()
+        Dim icons As New BrireTia.XtraIconUserEngine(Color.Red, Color.Blue, "42")
+        Using tray As New NotifyIcon
+            For Each create As Action(Of NotifyIcon) In New Action(Of NotifyIcon)() {AddressOf icons.CreateIcon_Pie, AddressOf icons.CreateIcon_Bar}
+                tray.Icon = Nothing
+                create(tray)
+                Dim image As Bitmap = tray.Icon.ToBitmap()
+                Dim drawn As Integer = 0
+                For x As Integer = 0 To 15
+                    For y As Integer = 0 To 15
+                        If image.GetPixel(x, y).A > 0 Then drawn += 1
+                    Next
+                Next
+                Assert.True(drawn > 10)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADrawingThatThrowsGivesTheErrorBitmap()
         Dim chart As PieChunkCollection = ThreePieces()
         chart.ChartBaseProperties = Nothing
