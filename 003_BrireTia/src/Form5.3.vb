@@ -273,6 +273,8 @@ Partial Public Class Form5
         ' Settings are loaded first, because set_defaults turns them into checkbox states and
         ' actions.
         getRegistry()
+        ' An x.0 version turned the idle-task option off above, whatever getRegistry read.
+        If Not CheckBox11.Enabled Then idle = False
         ' An expired, unregistered start shows the lock page whatever Tray says, and runs no
         ' saved start action and no cache upkeep.
         If LibProtector.HasExpired And Not Verify(UserID, Key) Then
@@ -509,11 +511,11 @@ os:
     End Sub
 
     Private Sub TrackBar1_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll
-        Label6.Text = "Value : " + TrackBar1.Value.ToString + " Sec "
         ' The timer rejects an interval of 0, so the slider is held at 1 second at least.
         If TrackBar1.Value = 0 Then
             TrackBar1.Value = 1
         End If
+        Label6.Text = "Value : " + TrackBar1.Value.ToString + " Sec "
         ' Stored in milliseconds. For example, slider value 5 gives 5000.
         Timer2.Interval = 1000 * TrackBar1.Value
         registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Interval", Timer2.Interval)

@@ -815,7 +815,7 @@ l0:
         End With
         With PieChart.piepiece
             .Color = System.Drawing.Color.DarkGray
-            If after <> 0 Then
+            If user_counter <> 0 Then
                 If user_counter <> 0 Then
                     ' Each slice is rounded on its own by CInt, so the slices need not add up
                     ' to 100. Example: 4 of 80 gives 5, and three slices of 1/3 give 33 each,
@@ -905,6 +905,8 @@ l0:
 
         Dim a As PictureBox = pb
 
+        ' The chart of the last tick is released before the new one takes its place.
+        If Not (a.BackgroundImage Is Nothing) Then a.BackgroundImage.Dispose()
         a.BackgroundImage = CType(myImage, Image)
         a.Show()
 
