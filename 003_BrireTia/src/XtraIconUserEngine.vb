@@ -18,6 +18,19 @@ Public Class XtraIconUserEngine
     Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
     End Function
 
+    ''' <summary>
+    ''' Swaps Iconx for a copy that owns a handle of its own, destroys the one GetHicon made, and
+    ''' disposes the drawing objects.
+    ''' </summary>
+    Private Sub ReleaseIcon(ByVal ParamArray drawing() As IDisposable)
+        Dim hIcon As IntPtr = Iconx.Handle
+        Iconx = CType(Iconx.Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
+        For Each item As IDisposable In drawing
+            item.Dispose()
+        Next
+    End Sub
+
     Public Sub New(ByVal Col1 As Drawing.Color, ByVal col2 As Drawing.Color, ByVal name As String)
         Cl1 = Col1
         cl2 = col2
@@ -40,17 +53,7 @@ Public Class XtraIconUserEngine
         Dim MyBrush As New Drawing.SolidBrush(cl2)
         g.DrawString(s, myFont, Myblack, -2, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
-        ' The copy owns a handle of its own, so the one GetHicon made is destroyed here, and the
-        ' drawing objects with it.
-        Dim hIcon As IntPtr = Iconx.Handle
-        Iconx = CType(Iconx.Clone(), System.Drawing.Icon)
-        DestroyIcon(hIcon)
-        g.Dispose()
-        Bitmap.Dispose()
-        myFont.Dispose()
-        Myblack.Dispose()
-        MyPen.Dispose()
-        MyBrush.Dispose()
+        ReleaseIcon(g, Bitmap, myFont, Myblack, MyPen, MyBrush)
 
         ' With no NotifyIcon passed, the icon is still built and kept in Iconx.
         If Not (ni Is Nothing) Then
@@ -86,17 +89,7 @@ Public Class XtraIconUserEngine
         Dim x1 As Integer = IconRes * x / 100
         g.DrawString(s, myFont, Myblack, -1, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
-        ' The copy owns a handle of its own, so the one GetHicon made is destroyed here, and the
-        ' drawing objects with it.
-        Dim hIcon As IntPtr = Iconx.Handle
-        Iconx = CType(Iconx.Clone(), System.Drawing.Icon)
-        DestroyIcon(hIcon)
-        g.Dispose()
-        Bitmap.Dispose()
-        myFont.Dispose()
-        Myblack.Dispose()
-        MyPen.Dispose()
-        MyBrush.Dispose()
+        ReleaseIcon(g, Bitmap, myFont, Myblack, MyPen, MyBrush)
 
         If Not (ni Is Nothing) Then
 
