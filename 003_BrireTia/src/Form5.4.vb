@@ -816,12 +816,10 @@ l0:
         With PieChart.piepiece
             .Color = System.Drawing.Color.DarkGray
             If user_counter <> 0 Then
-                If user_counter <> 0 Then
-                    ' Each slice is rounded on its own by CInt, so the slices need not add up
-                    ' to 100. Example: 4 of 80 gives 5, and three slices of 1/3 give 33 each,
-                    ' 99 in all.
-                    .Percent = CInt((user_counter / Total_Process) * 100)
-                End If
+                ' Each slice is rounded on its own by CInt, so the slices need not add up
+                ' to 100. Example: 4 of 80 gives 5, and three slices of 1/3 give 33 each,
+                ' 99 in all.
+                .Percent = CInt((user_counter / Total_Process) * 100)
             Else
                 .Percent = 0
 
