@@ -48,11 +48,11 @@ start)
     shift 2
     case "$program" in
     RunFromSetup)
-        "${XVFB[@]}" mono 001_RunFromSetup/src/$OUT/RunFromSetup.exe "$@"
+        "${XVFB[@]}" mono src/RunFromSetup/$OUT/RunFromSetup.exe "$@"
         ;;
     BrireTia)
         mono stubs/InstallKeys/$OUT/InstallKeys.exe
-        "${XVFB[@]}" unshare --pid --fork --mount-proc mono 003_BrireTia/src/$OUT/BrireTia.exe "$@"
+        "${XVFB[@]}" unshare --pid --fork --mount-proc mono src/BrireTia/$OUT/BrireTia.exe "$@"
         ;;
     *)
         echo "start RunFromSetup PROGRAM [ARGS...] | start BrireTia" >&2
