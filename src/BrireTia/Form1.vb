@@ -582,7 +582,7 @@ ErrorHandler:
                     NewController.donewmonitorlist()
                 End If
 
-                printotooltip()
+                printtotooltip()
                 NotifyIcon1.Visible = False
                 NotifyIcon2.Visible = True
 
@@ -599,7 +599,7 @@ ErrorHandler:
     End Sub
 
     ' used to print the processes under the tooltip
-    Private Sub printotooltip()
+    Private Sub printtotooltip()
         'loop through the array of bound processes
         NotifyIcon2.Text = " Process Names: "
         Dim Desc As IEnumerator = NewController.myMonitorList.GetEnumerator()

@@ -11,14 +11,14 @@ Partial Public Class Form5
     Private Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
 
         Dim Change As Boolean = True
-        Dim xix As Int32
+        Dim i As Int32
         Dim currentitem As String
 
-        For xix = 0 To ListView1.SelectedItems.Count - 1
+        For i = 0 To ListView1.SelectedItems.Count - 1
 
-            If ListView1.SelectedItems(xix).Selected = Change Then
+            If ListView1.SelectedItems(i).Selected = Change Then
 
-                currentitem = UCase(ListView1.SelectedItems(xix).Text)
+                currentitem = UCase(ListView1.SelectedItems(i).Text)
 
             End If
 
@@ -48,7 +48,7 @@ Partial Public Class Form5
                 TabControl1.TabPages.Add(TabPage7)
                 TabControl1.TabPages.Add(TabPage8)
                 initMyPrioritylist()
-                Upadte_listView2()
+                Update_listView2()
                 init_shutdown_editor()
             Case UCase("EXCLUDE LIST")
                 TabControl1.TabPages.Add(TabPage4)
@@ -239,8 +239,8 @@ Partial Public Class Form5
         ServiceControl = New Service
         CacheControl = New CacheEngine
         memory = New MemoryStats
-        UpperLevel_Precent = 10
-        LowerLevel_precent = 10
+        UpperLevel_Percent = 10
+        LowerLevel_Percent = 10
         initMemGraph()
         ' The registry helper must be created before getRegistry runs below.
         registry = New GalteTec.RegUtils

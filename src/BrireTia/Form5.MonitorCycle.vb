@@ -235,7 +235,7 @@ l0:
                         NewController.donewmonitorlist()
                     End If
 
-                    printotooltip()
+                    printtotooltip()
 
                     NotifyIcon2.Visible = True
 
@@ -334,7 +334,7 @@ l0:
     ''' NotifyIcon.Text throws ArgumentException above 63 characters, so a long name list jumps
     ''' to l0 and the tooltip falls back to a plain process count.
     ''' </summary>
-    Private Sub printotooltip()
+    Private Sub printtotooltip()
         Dim item As Object
 
         NotifyIcon2.Text = " Process Names: "
@@ -646,7 +646,7 @@ L0:
         Process.Start("http://www.vendor.example/help.html")
     End Sub
 
-    Public Sub Upadte_listView2()
+    Public Sub Update_listView2()
         Dim count As Integer
         Dim Proc As Process
         Dim mModule As ProcessModule
@@ -701,7 +701,7 @@ l0:
         Next
 
 
-        Call Upadte_listView2()
+        Call Update_listView2()
 
     End Sub
 
@@ -735,7 +735,7 @@ l0:         MsgBox("Failed to Kill" & p.ProcessName)
             'Registry
             registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "CheckRespond", CheckRespond)
 
-            ' CheckRespond and RespondController change together. calcualte tests for Nothing,
+            ' CheckRespond and RespondController change together. calculate tests for Nothing,
             ' and BuildPie relies on the flag.
             RespondController = Nothing
             System.GC.Collect()
@@ -770,7 +770,7 @@ l0:
         End If
     End Sub
 
-    Public Sub calcualte()
+    Public Sub calculate()
         Const RespondRun As Boolean = True
         after = 0
 
@@ -800,7 +800,7 @@ l0:
         Dim PieChart As New Pie.PieChunkCollection
         pb = PictureBox4
 
-        calcualte()
+        calculate()
         With PieChart.ChartBaseProperties
             .Height = 100
             .Width = 120

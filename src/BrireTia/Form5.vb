@@ -117,8 +117,8 @@ Partial Public Class Form5
     Dim cpu As Cpu
     Dim OS As OperatingSystem
     Dim Vs As Version
-    Dim UpperLevel_Precent As Integer
-    Dim LowerLevel_precent As Integer
+    Dim UpperLevel_Percent As Integer
+    Dim LowerLevel_Percent As Integer
     Dim tempProcess As DefaultSystemProcess
     Dim security As PS_Enc.KeyGen
     Dim User As PS_Enc.KeyGen
@@ -148,13 +148,13 @@ Partial Public Class Form5
 
     ''' <summary>
     ''' Puts the memory graph into Panel1. Its normal band is a memory load between
-    ''' LowerLevel_precent and 100 - UpperLevel_Precent.
+    ''' LowerLevel_Percent and 100 - UpperLevel_Percent.
     ''' </summary>
     Public Sub initMemGraph()
         MemGraph = New track.RealTime_Graph
         MemGraph.Dock = DockStyle.Fill
-        MemGraph.LowerRange = LowerLevel_precent
-        MemGraph.UpperRange = 100 - UpperLevel_Precent
+        MemGraph.LowerRange = LowerLevel_Percent
+        MemGraph.UpperRange = 100 - UpperLevel_Percent
         Panel1.Controls.Add(MemGraph)
     End Sub
 
@@ -185,10 +185,10 @@ Partial Public Class Form5
     End Sub
 
     ''' <summary>
-    ''' Frees memory when the free physical memory falls below LowerLevel_precent of the total.
+    ''' Frees memory when the free physical memory falls below LowerLevel_Percent of the total.
     ''' </summary>
     Private Sub updatemem()
-        Dim least As Long = memory.TotalMB() * LowerLevel_precent \ 100
+        Dim least As Long = memory.TotalMB() * LowerLevel_Percent \ 100
         If memory.FreeMB() < least Then
             FreeMemory(CInt(least - memory.FreeMB()))
         End If
@@ -309,12 +309,12 @@ Partial Public Class Form5
     End Sub
 
     ''' <summary>
-    ''' Keeps the file cache's working set between LowerLevel_precent and UpperLevel_Precent of
+    ''' Keeps the file cache's working set between LowerLevel_Percent and UpperLevel_Percent of
     ''' the physical memory.
     ''' </summary>
     Private Sub CacheTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CacheTimer.Tick
         Dim totalKB As Long = memory.TotalMB() * 1024
-        CacheControl.SetLimits(CUInt(totalKB * LowerLevel_precent \ 100), CUInt(totalKB * UpperLevel_Precent \ 100))
+        CacheControl.SetLimits(CUInt(totalKB * LowerLevel_Percent \ 100), CUInt(totalKB * UpperLevel_Percent \ 100))
     End Sub
 
     Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click

@@ -6,8 +6,8 @@ Public Class RealTime_Graph
     ''' The sampling thread is built here and started at the end of the constructor. It runs until
     ''' Dispose sets flag.
     ''' </summary>
-    Dim otter As New System.Threading.ThreadStart(AddressOf MyThreadProc)
-    Dim oThread As New System.Threading.Thread(otter)
+    Dim oThreadStart As New System.Threading.ThreadStart(AddressOf MyThreadProc)
+    Dim oThread As New System.Threading.Thread(oThreadStart)
     Dim mover As Integer = 0
     Dim flag As Boolean = False
 
