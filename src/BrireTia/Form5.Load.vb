@@ -10,13 +10,12 @@ Partial Public Class Form5
     ''' </summary>
     Private Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
 
-        Dim Change As Boolean = True
         Dim i As Int32
         Dim currentitem As String
 
         For i = 0 To ListView1.SelectedItems.Count - 1
 
-            If ListView1.SelectedItems(i).Selected = Change Then
+            If ListView1.SelectedItems(i).Selected = True Then
 
                 currentitem = UCase(ListView1.SelectedItems(i).Text)
 

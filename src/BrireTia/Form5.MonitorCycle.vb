@@ -127,7 +127,6 @@ Partial Public Class Form5
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, _
                       ByVal e As System.EventArgs) Handles Timer1.Tick
-        Const Normal As Boolean = True
 
 
         ' The l0 label is reached by falling through as well, so the priority step below runs
@@ -150,7 +149,7 @@ l0:
         MyProcess = Process.GetCurrentProcess()
         ' Shown on screen, this process runs at Normal. Hidden in the tray it drops to
         ' BelowNormal so it yields to the processes it boosts.
-        If Me.Visible = Normal Then
+        If Me.Visible = True Then
 
             MyProcess.PriorityClass = ProcessPriorityClass.Normal
 
@@ -166,7 +165,6 @@ l0:
 
     Private Sub Core()
 
-        Const ProcessRun As Boolean = True
         On Error GoTo l0
         Dim x As Object
         Label1.Text = "Status: Checking OS"
@@ -174,7 +172,7 @@ l0:
 
         ' And binds tighter than Or, so this reads as (recover And Not isbusy And Not game) Or
         ' gameisdead. A dead game restores priorities even while isbusy is set.
-        If NewController.recover = ProcessRun And Not NewController.isbusy And Not NewController.game Or NewController.gameisdead = ProcessRun Then
+        If NewController.recover = True And Not NewController.isbusy And Not NewController.game Or NewController.gameisdead = True Then
 
             tempProcess.setbackpriority()
             Label1.Text = "Status"
@@ -201,7 +199,7 @@ l0:
                     Label25.Text = "Status :Not Busy"
                 Else
 
-                    If NewController.game = ProcessRun And x = False Then
+                    If NewController.game = True And x = False Then
 
                         ' Defaults are captured only on the first busy game pass of this call
                         ' and before setMonitorProcess and SetSystemProcess change anything,
@@ -221,7 +219,7 @@ l0:
                 End If
 
             Else
-                If NewController.isbusy = ProcessRun Then
+                If NewController.isbusy = True Then
 
                     ' Mode 1 reapplies the monitor and system priorities on every busy pass,
                     ' while mode 0 only refreshes the monitor list.
@@ -246,13 +244,13 @@ l0:
 
 
         ' If Active is also true, BoostFor runs a second time at the end of the pass.
-        If boostfor = ProcessRun Then
+        If boostfor = True Then
 
             NewController.BoostFor()
         End If
 
 
-        If CheckRespond = ProcessRun Then
+        If CheckRespond = True Then
             Label25.Text = "Status :Check Respond "
 
             RespondController.handle_notrespond()
@@ -261,7 +259,7 @@ l0:
         End If
 
 
-        If ActivateShutDown = ProcessRun Then
+        If ActivateShutDown = True Then
             killshutdown()
 
             TextBox6.Text = TextBox6.Text & vbCrLf & "ShutDown Done"
@@ -269,7 +267,7 @@ l0:
 
         ' The user list runs only when boosting is skipped above, because the boost branch
         ' requires EnableUserPriority to be False.
-        If EnableUserPriority = ProcessRun Then
+        If EnableUserPriority = True Then
             RunUserList()
             Label25.Text = "Status :User List"
 
@@ -277,7 +275,7 @@ l0:
         End If
         Label25.Text = "Status :Done"
 
-        If CBool(NewController.Active) = ProcessRun Then
+        If CBool(NewController.Active) = True Then
             NewController.BoostFor()
         End If
 l0:
@@ -290,12 +288,11 @@ l0:
         ' mid-loop; the statements after the failing one still run.
         On Error Resume Next
         Dim oP As Process
-        Dim ProcessRun As Boolean = True
 
         For Each oP In Diagnostics.Process.GetProcesses()
             ' Names already in UserPriorityCache are skipped by the empty branch, so each name
             ' is set at most once while it stays cached. Keys are compared in upper case.
-            If UserPriorityCache.Contains(UCase(oP.ProcessName)) = ProcessRun Then
+            If UserPriorityCache.Contains(UCase(oP.ProcessName)) = True Then
             ElseIf myPriorityList.Contains(UCase(oP.ProcessName)) Then
                 Select Case UCase(myPriorityList(UCase(oP.ProcessName)))
                     ' NORMAL does not count as a user change. An unknown value also falls back
@@ -355,7 +352,6 @@ l0:
 
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 
-        Const Mode As Boolean = True
         Label21.Text = "Applications : "
         Label21.Text = Label21.Text & NewController.office_counter.ToString
 
@@ -373,7 +369,7 @@ l0:
         Label25.Text = "Status: Starting New Cycle"
 
         BuildPie()
-        If NewUserList = Mode Then
+        If NewUserList = True Then
             NewController.getUserList()
         End If
 
