@@ -174,7 +174,6 @@ ErrorHandler:
 
     'read registry of current user
     Sub SetDefaults()
-        Dim count As Object
         Label1.Text = "Status: Set Defaults"
 
         ' An error stops the rest of the setup, leaving later menu checks and timers as the
@@ -992,27 +991,18 @@ catcher:
 
 
         Dim myModule As System.Reflection.Module
-        Dim myAssembly As System.Reflection.Assembly
-        Dim Modules() As System.Reflection.Module
-        Dim RegStatus As Boolean
         ' Checked means start-with-Windows is on. Clicking while unchecked writes the executable
         ' path; otherwise an empty path is written. The result of RegSetRunStatus is not used.
         If MenuItem29.Checked = False Then
             ' Generate the executible path
-            myAssembly = System.Reflection.Assembly.GetExecutingAssembly()
-            Modules = myAssembly.GetModules
-            myModule = Modules(0)
+            myModule = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
 
             ' Start XtraWarp up on GIU Login
-            RegStatus = New RegUtils().RegSetRunStatus("xtrawarp", myModule.FullyQualifiedName)
+            Call New RegUtils().RegSetRunStatus("xtrawarp", myModule.FullyQualifiedName)
             MenuItem29.Checked = True
-            myModule = Nothing
-            RegStatus = False
         Else
             MenuItem29.Checked = False
-            Dim RegStatus2 As Boolean
-            RegStatus2 = New RegUtils().RegSetRunStatus("xtrawarp", "")
-            RegStatus2 = False
+            Call New RegUtils().RegSetRunStatus("xtrawarp", "")
         End If
 
     End Sub
@@ -1033,11 +1023,10 @@ catcher:
 
     End Sub
     Private Sub smarton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles smarton.Click
-        Dim counter As Object
         On Error GoTo failed
         smarton.Checked = True
         NewController.smart = True
-        smartoff.Checked = counter
+        smartoff.Checked = False
         registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "Smart", NewController.smart)
         Return
 failed:

@@ -216,8 +216,6 @@ Partial Public Class Form5
     End Sub
 
     Private Sub Form5_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sure As Object
-
         Me.ShowInTaskbar = True
 
         OS = Environment.OSVersion
@@ -290,9 +288,6 @@ Partial Public Class Form5
 
         security = New PS_Enc.KeyGen
         User = New PS_Enc.KeyGen
-
-        sure = False
-
 
         Me.Visible = False
 

@@ -601,9 +601,7 @@ L0:
             ' The first module of the executing assembly gives the full path of the program
             ' file registered for startup.
             Dim ModuleObj As [Module] = Assembly.GetExecutingAssembly().GetModules()(0)
-            Dim isset As Boolean = New GalteTec.RegUtils().RegSetRunStatus("xtrawarp", ModuleObj.FullyQualifiedName)
-            ModuleObj = Nothing
-            isset = False
+            Call New GalteTec.RegUtils().RegSetRunStatus("xtrawarp", ModuleObj.FullyQualifiedName)
 
             'Registry
             registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "windows", windows)
@@ -611,11 +609,8 @@ L0:
         Else
             windows = False
 
-            Dim ModuleObj As [Module] = Assembly.GetExecutingAssembly().GetModules()(0)
             ' An empty path is passed when starting with Windows is turned off.
-            Dim isset As Boolean = New GalteTec.RegUtils().RegSetRunStatus("xtrawarp", "")
-            ModuleObj = Nothing
-            isset = False
+            Call New GalteTec.RegUtils().RegSetRunStatus("xtrawarp", "")
 
             'Registry
             registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config", "windows", windows)
@@ -792,9 +787,7 @@ l0:
     Public Sub BuildPie()
         Const CheckRespondRun As Boolean = True
         On Error GoTo l0
-        Dim pb As PictureBox
         Dim PieChart As New Pie.PieChunkCollection
-        pb = PictureBox4
 
         calculate()
         With PieChart.ChartBaseProperties
@@ -897,14 +890,11 @@ l0:
         PieChart.Dispose()
 
 
-        Dim a As PictureBox = pb
-
         ' The chart of the last tick is released before the new one takes its place.
-        If Not (a.BackgroundImage Is Nothing) Then a.BackgroundImage.Dispose()
-        a.BackgroundImage = CType(myImage, Image)
-        a.Show()
+        If Not (PictureBox4.BackgroundImage Is Nothing) Then PictureBox4.BackgroundImage.Dispose()
+        PictureBox4.BackgroundImage = myImage
+        PictureBox4.Show()
 
-        a = Nothing
         Exit Sub
 l0:
     End Sub

@@ -35,7 +35,6 @@ Public Class XtraIconUserEngine
         Cl1 = Col1
         cl2 = col2
         s = name
-        Dim myFont As New System.Drawing.Font("Times New Roman", 5)
     End Sub
     Sub CreateIcon_Pie(ByVal ni As NotifyIcon)
         ' Any failure below jumps to label 1. Main must already be set, because the handler shows
@@ -86,7 +85,6 @@ Public Class XtraIconUserEngine
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         Dim MyPen As New Drawing.Pen(Cl1, 2)
         Dim MyBrush As New Drawing.SolidBrush(cl2)
-        Dim x1 As Integer = IconRes * x / 100
         g.DrawString(s, myFont, Myblack, -1, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
         ReleaseIcon(g, Bitmap, myFont, Myblack, MyPen, MyBrush)

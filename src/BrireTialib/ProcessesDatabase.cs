@@ -215,7 +215,7 @@ namespace BrireTialib
 
             // This runs on every construction, not only the first, and it runs before the one-time
             // block. The registry value is rewritten each time an instance is created.
-            new RegUtils().RegSetKeyValue("Software\\XtraToolZ\\BrireTia", KEY_LIBVERSION, (object)System.Convert.ToUInt32(LIBVERSION));
+            new RegUtils().RegSetKeyValue("Software\\XtraToolZ\\BrireTia", KEY_LIBVERSION, System.Convert.ToUInt32(LIBVERSION));
 
             // m_b1ST is static and starts true, so the four tables are built only by the first
             // instance created in the application domain. Later instances skip this block and

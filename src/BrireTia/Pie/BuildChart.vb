@@ -65,7 +65,6 @@ Namespace Pie
                 format.Alignment = StringAlignment.Center
                 format.LineAlignment = StringAlignment.Center
                 g.DrawString(PieChart.Title, tFont, brush, rect, format)
-                rect = New RectangleF
                 format.Dispose()
                 tFont.Dispose()
             End If
@@ -87,7 +86,6 @@ Namespace Pie
                 ' The pen stays at width 1 from here on. Only the whole-pie ellipse uses width 2.
                 pen.Width = 1
                 g.DrawRectangle(pen, TitleBox)
-                TitleBox = New Rectangle
             End If
 
             For Each piePiece In PiePieces
@@ -147,7 +145,6 @@ Namespace Pie
                     KeyBox = New Rectangle(0, PieChart.Height + 32, keyLen * PieChart.KeyFontSize * 0.9, KeyYPos)
                 End If
                 g.DrawRectangle(pen, KeyBox)
-                KeyBox = New Rectangle
             End If
             ' Only the drawing objects are disposed here. The bitmap is handed back to the caller.
             g.Dispose()
