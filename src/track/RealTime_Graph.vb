@@ -177,7 +177,7 @@ Public Class RealTime_Graph
         While flag = False
             ' With Grid 12 the offset cycles 0, 2, 4, 6, 8, 10, 0. The vertical lines drift left
             ' and jump back one cell.
-            If mover >= mGrid - 2 Then
+            If mover >= mGrid - intDivision Then
                 mover = 0
             Else
                 mover = mover + intDivision
