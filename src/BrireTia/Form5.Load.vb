@@ -1,5 +1,4 @@
 Imports System.Timers
-Imports briretia.graphing
 Partial Public Class Form5
     Inherits System.Windows.Forms.Form
 

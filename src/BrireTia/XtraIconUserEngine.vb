@@ -1,6 +1,3 @@
-Imports BrireTia.Win32
-Imports BrireTia.RenmeTixConsumer
-
 Public Class XtraIconUserEngine
     Public Main As Form5
     Dim g As System.Drawing.Graphics
