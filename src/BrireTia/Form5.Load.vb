@@ -164,7 +164,6 @@ Partial Public Class Form5
         Engine_Object.myLib = New BrireTialib.ProcessesDatabase
         Dim i As Int32 = 0
         Dim item As Object
-        Dim A As IDictionaryEnumerator
         Dim t As Int32 = 0
         t = Convert.ToInt32(registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\Config\\list", "SizeList"))
 
@@ -172,8 +171,6 @@ Partial Public Class Form5
 
             UserList.Add(registry.RegGetKeyValue("Software\\ObtaVio\\xtrawarp\\Config\\list", CStr(i)))
         Next i
-        A = Engine_Object.myLib.AppsProcHash.GetEnumerator
-        i = i + 1
         Dim procs() As Process = System.Diagnostics.Process.GetProcesses()
         Dim proc As Process = Nothing
 

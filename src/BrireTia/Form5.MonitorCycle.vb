@@ -96,13 +96,10 @@ Partial Public Class Form5
 
         Dim Listindex As Integer
 
-        Dim lists As New ArrayList()
         ' Each checked item is stored under its index as the value name. Example: 3 items give
         ' "0", "1" and "2" with SizeList 3, and an empty list gives SizeList 0.
         ' Higher-numbered values from an earlier, longer list stay in the key.
         For Listindex = 0 To CheckedListBox1.CheckedItems.Count - 1
-            lists.Add(UCase(CheckedListBox1.CheckedItems(Listindex)))
-
             'Registry
             registry.RegSetKeyValue("Software\\ObtaVio\\xtrawarp\\Config\\list", CStr(Listindex), CheckedListBox1.CheckedItems(Listindex))
 
@@ -641,7 +638,6 @@ L0:
         Dim count As Integer
         Dim Proc As Process
         Dim mModule As ProcessModule
-        Dim processlist As New ArrayList()
         Dim fortemp As New ArrayList()
         count = 0
 

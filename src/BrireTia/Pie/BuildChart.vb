@@ -47,7 +47,6 @@ Namespace Pie
             Dim ShadowArea As New RectangleF(x + 7, y + 22, PieChart.Width, PieChart.Height)
 
             Dim KeyYPos As Integer = 25
-            Dim bBox As Integer = 0
 
             Dim piePiece As PieChunkProperties
 
