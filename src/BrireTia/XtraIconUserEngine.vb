@@ -76,15 +76,15 @@ Public Class XtraIconUserEngine
         Const IconRes As Integer = 16
         Dim Bitmap As System.Drawing.Bitmap
         Dim myFont As New System.Drawing.Font("Arial", 7, FontStyle.Bold)
-        Dim Myblack As New System.Drawing.SolidBrush(Color.Yellow)
+        Dim MyYellow As New System.Drawing.SolidBrush(Color.Yellow)
         Bitmap = New Bitmap(IconRes, IconRes)
         g = System.Drawing.Graphics.FromImage(Bitmap)
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         Dim MyPen As New Drawing.Pen(Cl1, 2)
         Dim MyBrush As New Drawing.SolidBrush(cl2)
-        g.DrawString(s, myFont, Myblack, -1, 2)
+        g.DrawString(s, myFont, MyYellow, -1, 2)
         Iconx = System.Drawing.Icon.FromHandle(Bitmap.GetHicon)
-        ReleaseIcon(g, Bitmap, myFont, Myblack, MyPen, MyBrush)
+        ReleaseIcon(g, Bitmap, myFont, MyYellow, MyPen, MyBrush)
 
         If Not (ni Is Nothing) Then
 
